@@ -102,6 +102,17 @@ Namespace Serial.Devices.Control
                 m_indicators.poll_interval = milliseconds
             End If
         End Sub
+        Public Sub startPolling()
+            m_indicators = New indicators(AddressOf Captured, AddressOf writeline, AddressOf flash)
+            m_indicators.startPolling(True)
+            ubtnReader.Tag = m_indicators.reader
+            ubtnScales.Tag = m_indicators.scales
+            toolbarMgr.Tools("Stop").SharedProps.Visible = True
+            toolbarMgr.Tools("Start").SharedProps.Visible = False
+            btnStop.Visible = True
+            btnStart.Visible = False
+            tmrFlash.Enabled = True
+        End Sub
         Public Sub stopPolling()
             If Not IsNothing(m_indicators) Then
                 m_indicators.stopPolling()
