@@ -9,7 +9,7 @@ bash stubs/devices/devices.sh start "$out/serial" reader scales || exit 1
 bash stubs/devices/devices.sh start "$out/logger" datalogger || { bash stubs/devices/devices.sh stop "$out/serial"; exit 1; }
 packages=$(dotnet nuget locals global-packages --list | sed 's/^global-packages: //')
 runner=$packages/xunit.runner.console/2.9.3/tools/net472/xunit.console.exe
-HOME=$out LD_PRELOAD=$root/stubs/devices/bin/ptyshim.so MONO_IOMAP=all \
+HOME=$out LD_PRELOAD=$root/stubs/devices/bin/ptyshim.so \
   xvfb-run -a mono "$runner" "$out/tests.dll" -noshadow -xml "$out/results.xml" 2>&1 | tee "$out/results.log"
 rc=${PIPESTATUS[0]}
 bash stubs/devices/devices.sh stop "$out/serial"
