@@ -66,7 +66,7 @@ Public Module testHost
     End Function
 
     Public Function logWindow() As frmTextBox
-        Return Application.OpenForms.OfType(Of frmTextBox)().FirstOrDefault()
+        Return Application.OpenForms.OfType(Of frmTextBox)().LastOrDefault()
     End Function
 
 End Module
