@@ -36,13 +36,24 @@ Namespace Serial.Devices.Control
         End Function
 
         ''' <summary>
-        ''' Writes one command line, waits WRITE_READ_DELAY_INTERVAL and returns what came back,
-        ''' without the closing line break.
+        ''' Writes one command line and returns what came back, without the closing line break.
+        ''' Waits in SMALL_INTERVAL steps until bytes have come and no more follow, or until
+        ''' WRITE_READ_DELAY_INTERVAL has passed with nothing.
         ''' </summary>
         Public Function writeRead(ByVal command As String) As String
             m_port.WriteLine(command)
-            Thread.Sleep(WRITE_READ_DELAY_INTERVAL)
-            Return m_port.ReadExisting().TrimEnd(ControlChars.Cr, ControlChars.Lf)
+            Dim answer As String = ""
+            Dim waited As Integer = 0
+            Do
+                Thread.Sleep(SMALL_INTERVAL)
+                waited += SMALL_INTERVAL
+                If m_port.BytesToRead > 0 Then
+                    answer &= m_port.ReadExisting()
+                ElseIf answer.Length > 0 Then
+                    Exit Do
+                End If
+            Loop Until answer.Length = 0 AndAlso waited >= WRITE_READ_DELAY_INTERVAL
+            Return answer.TrimEnd(ControlChars.Cr, ControlChars.Lf)
         End Function
 
         Public Sub close()

@@ -37,7 +37,7 @@ Namespace Serial.Devices.Control
             m_captured = captured
             m_message = message
             m_flash = flash
-            m_timer.Interval = POLL_INTERVAL
+            m_timer.Interval = globals.POLL_INTERVAL
         End Sub
 
 #Region " Properties "
