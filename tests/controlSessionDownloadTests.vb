@@ -41,8 +41,9 @@ Public Class controlSessionDownloadTests
     Public Sub supportedDataLoggersListsThePlugInsBesideTheProgram()
         m_ctl.ContextMenu.MenuItems(1).PerformClick()
         Dim text As String = logWindow().txtView.Text
-        Assert.Matches(" [12]\) File: session files", text)
-        Assert.Matches(" [12]\) Logger: serial data logger", text)
+        Assert.Matches(" [1-3]\) File: session files", text)
+        Assert.Matches(" [1-3]\) Logger: serial data logger", text)
+        Assert.Matches(" [1-3]\) Service: session service", text)
         Assert.Null(New PlugInController().FindPlugin("NoSuchLogger"))
     End Sub
 
@@ -102,6 +103,25 @@ Public Class controlSessionDownloadTests
 
         button("btnDelete").PerformClick()
         Assert.False(File.Exists(Path.Combine("logger", "day1.csv")))
+    End Sub
+
+    <Fact>
+    Public Sub startListsTheServiceOnlyWhenItConnects()
+        Directory.CreateDirectory("service")
+        writeSession("service", "remote1", "982000000000009,455,kg")
+        start("Service")
+        Dim sources As ComboBox = find(Of ComboBox)(m_ctl, "cboPlugins")
+        Assert.Equal(New Object() {"Logger", "Service", "File"}, sources.Items.Cast(Of Object)().ToArray())
+        Assert.Equal("remote1", LV.Items(0).Text)
+
+        LV.Items(0).Checked = True
+        button("btnDownload").PerformClick()
+        Assert.Equal("982000000000009", m_ctl.dsSession.SessionRecord.Rows(0)("EID"))
+
+        Directory.Delete("service", True)
+        button("btnStop").PerformClick()
+        button("btnStart").PerformClick()
+        Assert.Equal(New Object() {"Logger", "File"}, sources.Items.Cast(Of Object)().ToArray())
     End Sub
 
 End Class

@@ -11,12 +11,13 @@ Public Module testHost
 
     ''' <summary>
     ''' Makes the device folder the current directory, where the COMn links are, with empty
-    ''' "sessions" and "logger" folders.
+    ''' "sessions" and "logger" folders and no "service" folder.
     ''' </summary>
     Public Function useFolder(ByVal name As String) As String
         Dim dir As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, name)
         Directory.CreateDirectory(dir)
         Environment.CurrentDirectory = dir
+        If Directory.Exists("service") Then Directory.Delete("service", True)
         For Each sub_ As String In New String() {"sessions", "logger"}
             Directory.CreateDirectory(sub_)
             For Each f As String In Directory.GetFiles(sub_)

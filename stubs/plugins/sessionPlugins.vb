@@ -1,6 +1,7 @@
 ' Stand-in session plug-ins, written for this project from the library's ISession contract:
 ' the real session managers are outside code that can't be had. "File" serves the *.csv files of
-' ./sessions, "Logger" the sessions of the data logger on the serial port (LIST, GET, CLEAR).
+' ./sessions, "Logger" the sessions of the data logger on the serial port (LIST, GET, CLEAR),
+' "Service" those of a session service that manages its own connection (see serviceSession).
 ' A session is one record "EID,weight,units" a line.
 Imports dalritix.IO.Serial.Devices.Control
 Imports dalritix.IO.Serial.Devices.Interfaces
@@ -24,12 +25,12 @@ Friend Module sessionRecords
         Return n
     End Function
 
-    Public Function newInfo(ByVal name As String, ByVal model As String, ByVal type As IDevice.eDev) As PlugInInfo
+    Public Function newInfo(ByVal name As String, ByVal model As String, ByVal type As IDevice.eDev, Optional ByVal manageConnection As Boolean = False) As PlugInInfo
         Dim info As New PlugInInfo
         info.name = name
         info.model = model
         info.type = type
-        info.manageConnection = False
+        info.manageConnection = manageConnection
         Return info
     End Function
 
@@ -38,34 +39,41 @@ End Module
 Public Class fileSession
     Implements ISession
 
-    Private Const FOLDER As String = "sessions"
-
-    Public ReadOnly Property info() As PlugInInfo Implements ISession.info
+    ''' <summary>
+    ''' The folder, under the current directory, whose *.csv files are the sessions.
+    ''' </summary>
+    Protected Overridable ReadOnly Property folder() As String
         Get
-            Return newInfo("File", "session files (" & FOLDER & "/*.csv)", IDevice.eDev.file)
+            Return "sessions"
+        End Get
+    End Property
+
+    Public Overridable ReadOnly Property info() As PlugInInfo Implements ISession.info
+        Get
+            Return newInfo("File", "session files (" & folder & "/*.csv)", IDevice.eDev.file)
         End Get
     End Property
 
     Public Sub init(ByVal msg As IMessage) Implements ISession.init
     End Sub
 
-    Public Function isConnected() As Boolean Implements ISession.isConnected
+    Public Overridable Function isConnected() As Boolean Implements ISession.isConnected
         Return True
     End Function
 
-    Public Sub connect() Implements ISession.connect
+    Public Overridable Sub connect() Implements ISession.connect
     End Sub
 
-    Public Sub disConnect() Implements ISession.disConnect
+    Public Overridable Sub disConnect() Implements ISession.disConnect
     End Sub
 
     Private Function path(ByVal id As String) As String
-        Return System.IO.Path.Combine(FOLDER, id & ".csv")
+        Return System.IO.Path.Combine(folder, id & ".csv")
     End Function
 
     Public Function listSessions(ByRef nSessions As Integer) As struct_SessionObj() Implements ISession.listSessions
         Dim files() As String = New String() {}
-        If Directory.Exists(FOLDER) Then files = Directory.GetFiles(FOLDER, "*.csv")
+        If Directory.Exists(folder) Then files = Directory.GetFiles(folder, "*.csv")
         Array.Sort(files)
         Dim s(files.Length - 1) As struct_SessionObj
         For i As Integer = 0 To files.Length - 1
@@ -90,6 +98,42 @@ Public Class fileSession
     Public Function canClearSession(ByVal id As String) As Boolean Implements ISession.canClearSession
         Return True
     End Function
+
+End Class
+
+''' <summary>
+''' Stand-in for a session service: a source that manages its own connection, with no device on
+''' a serial port (manageConnection True). Its sessions are the *.csv files of ./service, served
+''' as fileSession serves ./sessions; it connects only when that folder exists.
+''' </summary>
+Public Class serviceSession
+    Inherits fileSession
+
+    Private m_connected As Boolean = False
+
+    Protected Overrides ReadOnly Property folder() As String
+        Get
+            Return "service"
+        End Get
+    End Property
+
+    Public Overrides ReadOnly Property info() As PlugInInfo
+        Get
+            Return newInfo("Service", "session service (" & folder & "/*.csv)", IDevice.eDev.dataLogger, True)
+        End Get
+    End Property
+
+    Public Overrides Function isConnected() As Boolean
+        Return m_connected
+    End Function
+
+    Public Overrides Sub connect()
+        m_connected = Directory.Exists(folder)
+    End Sub
+
+    Public Overrides Sub disConnect()
+        m_connected = False
+    End Sub
 
 End Class
 
