@@ -113,6 +113,7 @@ Public Class controlSessionDownloadTests
         Dim sources As ComboBox = find(Of ComboBox)(m_ctl, "cboPlugins")
         Assert.Equal(New Object() {"Logger", "Service", "File"}, sources.Items.Cast(Of Object)().ToArray())
         Assert.Equal("remote1", LV.Items(0).Text)
+        Assert.Equal("Downloaded 0 of 1 sessions", find(Of TextBox)(m_ctl, "tbxStatus").Text)
 
         LV.Items(0).Checked = True
         button("btnDownload").PerformClick()

@@ -278,6 +278,7 @@ Namespace Serial.Devices.Control
 
                     ' Lists sessions only if the checks above left m_isConnected True.
                     LV_fill()
+                    showStatus()
                 End If
             End If
         End Sub
