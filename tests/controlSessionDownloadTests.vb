@@ -1,5 +1,7 @@
 Imports dalritix.IO.Serial.Devices
 Imports dalritix.IO.Serial.Devices.Control
+Imports dalritix.IO.Serial.Devices.Interfaces
+Imports System.Reflection
 
 ''' <summary>
 ''' controlSessionDownload on a form, in the folder of the data logger stand-in (COM3).
@@ -103,6 +105,10 @@ Public Class controlSessionDownloadTests
 
         button("btnDelete").PerformClick()
         Assert.False(File.Exists(Path.Combine("logger", "day1.csv")))
+
+        Dim port As commport = m_ctl.getSessionDevice()
+        m_form.Dispose()
+        Assert.False(port.available())
     End Sub
 
     <Fact>
@@ -118,6 +124,10 @@ Public Class controlSessionDownloadTests
         LV.Items(0).Checked = True
         button("btnDownload").PerformClick()
         Assert.Equal("982000000000009", m_ctl.dsSession.SessionRecord.Rows(0)("EID"))
+
+        Dim service As ISession = CType(GetType(controlSessionDownload).GetField("m_session", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(m_ctl), ISession)
+        sources.SelectedItem = "File"
+        Assert.False(service.isConnected())
 
         Directory.Delete("service", True)
         button("btnStop").PerformClick()

@@ -1,6 +1,7 @@
 Imports dalritix.IO.Serial.Devices.Control
 Imports dalritix.IO.Serial.Devices.Interfaces
 Imports Infragistics.Win.Misc
+Imports System.Reflection
 
 ''' <summary>
 ''' ctrlSerialDevMgr on a form, in the folder of the reader (COM1) and scales (COM2) stand-ins.
@@ -88,6 +89,19 @@ Public Class ctrlSerialDevMgrTests
         reader.PerformClick()
         Assert.Equal(IDevice.eState.configuring, device.state)
         Assert.Equal(1, reader.ImageIndex)
+    End Sub
+
+    <Fact>
+    Public Sub disposingTheHostFormStopsPollingAndClosesTheLogWindow()
+        m_ctl.startPolling()
+        chooseOption("&View Captured Data...")
+        Dim window As Form = logWindow()
+        Dim port As commport = CType(control(Of UltraButton)("ubtnReader").Tag, commport)
+        Dim flashTimer As Timer = CType(GetType(ctrlSerialDevMgr).GetField("_tmrFlash", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(m_ctl), Timer)
+        m_form.Dispose()
+        Assert.True(window.IsDisposed)
+        Assert.False(port.available())
+        Assert.False(flashTimer.Enabled)
     End Sub
 
     <Fact>

@@ -29,7 +29,7 @@ Public Class frmTextBox
             ' The whole text is reassigned on every call, so each write costs more as the log
             ' grows.
             .Text = .Text + s + suffix
-            .SelectionStart = .Text.Length - 1
+            .SelectionStart = Math.Max(0, .Text.Length - 1)
             ' Select and ScrollToCaret bring the end of the text into view.
             .Select()
             .ScrollToCaret()

@@ -26,7 +26,7 @@ Namespace Serial.Devices.Control
 
         Protected components As System.ComponentModel.IContainer = Nothing
 
-        Public Overloads Sub Dispose()
+        Protected Overrides Sub Dispose(ByVal disposing As Boolean)
             Try
                 If Not IsNothing(m_fView) Then
                     m_fView.Close()
@@ -45,7 +45,7 @@ Namespace Serial.Devices.Control
             Catch
                 ' fuhgeddaboudit!!
             End Try
-            MyBase.Dispose(True)
+            MyBase.Dispose(disposing)
         End Sub
 
 #Region " Control definition "

@@ -232,15 +232,15 @@ Namespace Serial.Devices.Control
             Dim s As String = CType(cboPlugins.SelectedItem, String)
             Dim pInfo As PlugInInfo
             Dim devType As IDevice.eDev
+            If Not IsNothing(m_session) Then
+                If m_session.isConnected Then
+                    m_session.disConnect()
+                End If
+            End If
             m_isConnected = False
             m_session = Nothing
             m_session_device_commport = Nothing
             If (s.Length > 0) Then
-                If Not IsNothing(m_session) Then
-                    If m_session.isConnected Then
-                        m_session.disConnect()
-                    End If
-                End If
                 pInfo = Me.canManageSessionData(s)
                 If Not (IsNothing(pInfo)) Then
                     ' File sources have no port. An unknown type stops here before any plugin is
@@ -262,8 +262,10 @@ Namespace Serial.Devices.Control
                     m_session = m_PluginController.LaunchPlugIn(pInfo.name, Me)
                     ' Plugins that manage their own connection are connected here. Otherwise file
                     ' sources always count as connected, and device sources only if their port is
-                    ' available.
-                    If (pInfo.manageConnection) Then
+                    ' available. A plugin that fails to launch leaves the source offline.
+                    If IsNothing(m_session) Then
+                        m_isConnected = False
+                    ElseIf (pInfo.manageConnection) Then
                         m_isConnected = True
                         m_session.connect()
                         m_isConnected = m_session.isConnected()
@@ -276,7 +278,8 @@ Namespace Serial.Devices.Control
                     End If
 
 
-                    ' Lists sessions only if the checks above left m_isConnected True.
+                    ' Lists sessions only if the checks above left m_isConnected True, else
+                    ' empties the list.
                     LV_fill()
                     showStatus()
                 End If
@@ -475,10 +478,12 @@ Namespace Serial.Devices.Control
                         ' this guy is a service and there's no physical device required
                         m_session = m_PluginController.LaunchPlugIn(pI.name, Me)
                         ' m_session is replaced on every launch. The entry chosen in cboPlugins is
-                        ' relaunched there, so this instance only proves the plugin connects.
+                        ' relaunched there, so this instance only proves the plugin connects and
+                        ' is disconnected again.
                         If Not IsNothing(m_session) Then
                             m_session.connect()
                             If m_session.isConnected Then
+                                m_session.disConnect()
                                 cboPlugins.Items.Add(pI.name)
                                 m_isConnected = True
                                 LV.Enabled = True
@@ -567,6 +572,7 @@ Namespace Serial.Devices.Control
 
         Private Sub LV_fill()
             If Not m_isConnected Then
+                LV.Items.Clear()
                 Exit Sub
             End If
             Dim oldCur As Cursor

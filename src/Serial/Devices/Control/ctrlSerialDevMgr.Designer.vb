@@ -3,7 +3,7 @@ Namespace Serial.Devices.Control
     Partial Class ctrlSerialDevMgr
         Inherits System.Windows.Forms.UserControl
 
-        Public Overloads Sub Dispose()
+        Protected Overrides Sub Dispose(ByVal disposing As Boolean)
             Try
                 If Not IsNothing(m_fView) Then m_fView.Close()
                 If Not IsNothing(m_indicators) Then
@@ -15,14 +15,14 @@ Namespace Serial.Devices.Control
 
 
                 'NOTE: DO NOT REMOVE THE FOLLOWING LINES. REQUIRED BY WINFORMS DESIGNER
-                If Disposing Then
+                If disposing Then
                     If Not components Is Nothing Then
                         components.Dispose()
                     End If
                 End If
             Catch
             End Try
-            MyBase.Dispose(True)
+            MyBase.Dispose(disposing)
         End Sub
 
         Private components As System.ComponentModel.IContainer
