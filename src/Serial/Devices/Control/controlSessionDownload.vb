@@ -89,7 +89,7 @@ Namespace Serial.Devices.Control
         ''' </summary>
         Public ReadOnly Property NoWeight() As Single Implements dalritix.IO.Serial.Devices.Interfaces.IMessage.NoWeight
             Get
-                Return -9999
+                Return NULL_WEIGHT
             End Get
         End Property
 

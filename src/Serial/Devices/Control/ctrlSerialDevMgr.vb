@@ -39,7 +39,7 @@ Namespace Serial.Devices.Control
         ''' </summary>
         Public ReadOnly Property NoWeight() As Single
             Get
-                Return -9999
+                Return NULL_WEIGHT
             End Get
         End Property
         Public ReadOnly Property lastWeight() As Single
@@ -47,8 +47,7 @@ Namespace Serial.Devices.Control
                 If Not IsNothing(m_indicators) Then
                     Return (m_indicators.lastWeight)
                 Else
-                    ' This must stay equal to NoWeight.
-                    Return -9999
+                    Return NULL_WEIGHT
                 End If
             End Get
         End Property
