@@ -231,7 +231,6 @@ Namespace Serial.Devices.Control
             End If
             Dim s As String = CType(cboPlugins.SelectedItem, String)
             Dim pInfo As PlugInInfo
-            Dim devType As IDevice.eDev
             If Not IsNothing(m_session) Then
                 If m_session.isConnected Then
                     m_session.disConnect()
@@ -623,7 +622,6 @@ Namespace Serial.Devices.Control
         End Sub
 
         Private Sub getSession(ByRef session As struct_SessionObj)
-            Dim _date As DateTime
             Dim nRecs As Integer
             Dim strDate As String
 
@@ -632,7 +630,6 @@ Namespace Serial.Devices.Control
                 ' can't do a single session (yet)
                 Exit Sub
             End If
-            _date = session.date
             strDate = Format(session.date, "dddd dd mmm yyyy hh:mm:ss")
             indicators.session_ID = session.id
             emit("Downloading session: " & strDate & ", '" & session.name & "' data.")
