@@ -46,7 +46,7 @@ Namespace Serial.Devices.Control
         'Do not modify it using the code editor.
         <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
             Me.components = New System.ComponentModel.Container
-            Dim ToolStripMgr_Toolbar1 As Infragistics.Win.UltraWinToolbars.UltraToolbar = New Infragistics.Win.UltraWinToolbars.UltraToolbar("tbar")
+            Dim UltraToolbar1 As Infragistics.Win.UltraWinToolbars.UltraToolbar = New Infragistics.Win.UltraWinToolbars.UltraToolbar("tbar")
             Dim PopupMenuTool1 As Infragistics.Win.UltraWinToolbars.PopupMenuTool = New Infragistics.Win.UltraWinToolbars.PopupMenuTool("Options")
             Dim PopupMenuTool2 As Infragistics.Win.UltraWinToolbars.PopupMenuTool = New Infragistics.Win.UltraWinToolbars.PopupMenuTool("Options")
             Dim ButtonTool1 As Infragistics.Win.UltraWinToolbars.ButtonTool = New Infragistics.Win.UltraWinToolbars.ButtonTool("Start")
@@ -92,11 +92,11 @@ Namespace Serial.Devices.Control
             Me.toolbarMgr.DockWithinContainer = Me
             Me.toolbarMgr.ImageListSmall = Me.ImageList
             Me.toolbarMgr.ShowFullMenusDelay = 500
-            ToolStripMgr_Toolbar1.DockedColumn = 0
-            ToolStripMgr_Toolbar1.DockedRow = 0
-            ToolStripMgr_Toolbar1.Text = "tbar"
-            ToolStripMgr_Toolbar1.Tools.AddRange(New Infragistics.Win.UltraWinToolbars.ToolBase() {PopupMenuTool1})
-            Me.toolbarMgr.Toolbars.AddRange(New Infragistics.Win.UltraWinToolbars.UltraToolbar() {ToolStripMgr_Toolbar1})
+            UltraToolbar1.DockedColumn = 0
+            UltraToolbar1.DockedRow = 0
+            UltraToolbar1.Text = "tbar"
+            UltraToolbar1.Tools.AddRange(New Infragistics.Win.UltraWinToolbars.ToolBase() {PopupMenuTool1})
+            Me.toolbarMgr.Toolbars.AddRange(New Infragistics.Win.UltraWinToolbars.UltraToolbar() {UltraToolbar1})
             PopupMenuTool2.SharedProps.Caption = "Options"
             ButtonTool4.InstanceProps.IsFirstInGroup = True
             PopupMenuTool2.Tools.AddRange(New Infragistics.Win.UltraWinToolbars.ToolBase() {ButtonTool1, ButtonTool2, ButtonTool3, ButtonTool4})
