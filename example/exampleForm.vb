@@ -27,11 +27,6 @@ Public Class exampleForm
         Console.WriteLine("session records: " & ds.SessionRecord.Count.ToString())
     End Sub
 
-    Private Sub exampleForm_FormClosed(ByVal sender As Object, ByVal e As FormClosedEventArgs) Handles Me.FormClosed
-        m_devMgr.Dispose()
-        m_sessionDownload.Dispose()
-    End Sub
-
     <STAThread()> Public Shared Sub Main()
         Application.Run(New exampleForm)
     End Sub

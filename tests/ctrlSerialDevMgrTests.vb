@@ -20,7 +20,6 @@ Public Class ctrlSerialDevMgrTests
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        m_ctl.Dispose()
         m_form.Dispose()
     End Sub
 
